@@ -89,11 +89,8 @@ Public Class FormMain
         ' So we just convert it to a double and return it
 
         Try
-            ' Remove any commas from the input stream, and swap periods for comma
+            ' Remove any commas from the input stream
             s = s.Replace(",", "")
-            ' Double.Parse uses the current culture, so after this swap the value is read as a
-            ' decimal only where the comma is the decimal separator.
-            s = s.Replace(".", ",")
 
             ' Extract the value we want
             Dim temp As String
@@ -102,7 +99,7 @@ Public Class FormMain
             temp = s.Substring(s.IndexOf("Ch0=") + 4, 9)
 
             ' Convert it to a double
-            parseAux0 = Double.Parse(temp)
+            parseAux0 = Double.Parse(temp, Globalization.CultureInfo.InvariantCulture)
         Catch
 
             ' Catch any exception, just return a zero
@@ -114,16 +111,15 @@ Public Class FormMain
     Private Function parseAux1(ByVal s As String) As Double
 
         Try
-            ' Remove any commas from the input stream, and swap periods for comma
+            ' Remove any commas from the input stream
             s = s.Replace(",", "")
-            s = s.Replace(".", ",")
 
             ' Extract the value we want
             Dim temp As String
             temp = s.Substring(s.IndexOf("Ch1=") + 4, 9)
 
             ' Convert it to a double
-            parseAux1 = Double.Parse(temp)
+            parseAux1 = Double.Parse(temp, Globalization.CultureInfo.InvariantCulture)
 
         Catch
             ' Catch any exception, just return a zero
