@@ -3,7 +3,7 @@
 ' subscribed, streams the two aux input voltages that it was given.
 Public Class HF2Server
 
-    Public Const SamplePath As String = "/dev316/auxins/0/sample"
+    Private Const SamplePath As String = "/dev316/auxins/0/sample"
     Private Const Device As String = "/dev316"
 
     Private ReadOnly port As Integer
