@@ -115,7 +115,8 @@ Public Class HF2Server
             Exit Sub
         End If
         Dim word = line.Substring(0, space)
-        Dim path = Resolve(directory, If(word = "cd" OrElse word = "subs" OrElse word = "unsubs", line.Substring(space + 1).Trim(), word))
+        Dim argument = line.Substring(space + 1).Trim()
+        Dim path = Resolve(directory, If(word = "cd" OrElse word = "subs" OrElse word = "unsubs", argument, word))
         If path <> "/" AndAlso path <> Device AndAlso Not path.StartsWith(Device & "/") Then
             log.WriteLine("  no such device: " & path)
             Exit Sub
@@ -127,7 +128,7 @@ Public Class HF2Server
                 Case "subs", "unsubs"
                     If path = SamplePath Then connections(client) = (word = "subs")
                 Case Else
-                    nodes(path) = line.Substring(space + 1).Trim()
+                    nodes(path) = argument
             End Select
         End SyncLock
     End Sub
