@@ -11,7 +11,7 @@ Public Class FormMain
 
     Private Sub sendCommand(ByVal send As String)
 
-        ' If the connection failed at load, commands are silently dropped.
+        ' If the connection failed at load or was lost, commands are silently dropped.
         If connected = False Then
             Exit Sub
         End If
@@ -26,7 +26,12 @@ Public Class FormMain
         ' Characters outside ASCII are sent as '?'.
         ba2 = System.Text.Encoding.ASCII.GetBytes(send)
 
-        stream.Write(ba2, 0, ba2.Length)
+        Try
+            stream.Write(ba2, 0, ba2.Length)
+        Catch
+            ' The connection is lost
+            connected = False
+        End Try
 
     End Sub
 
@@ -43,13 +48,16 @@ Public Class FormMain
         Dim tempBuf As New [String]("")
 
         Try
-            ' We use a stream.Peek to determine if we have something to read
-            If sr.Peek Then
+            ' We use sr.Peek to determine if we have something to read: it gives -1 when the reader's
+            ' buffer is empty, so the stream is asked too
+            If sr.Peek >= 0 OrElse stream.DataAvailable Then
                 ' Only one line is consumed per tick.
                 output.Append(sr.ReadLine + vbCr + vbLf)
             End If
             Return (output.ToString)
         Catch
+            ' A read that times out leaves the connection up; a lost or reset one does not
+            connected = client.Connected
             Return ""
         End Try
 
@@ -149,8 +157,8 @@ Public Class FormMain
 
             connected = True
 
-            ' Each read blocks for at most 100 ms. When no data arrives, the read throws and
-            ' readBack returns an empty string.
+            ' Each read blocks for at most 100 ms. When no data arrives in that time, the read
+            ' throws and readBack returns an empty string.
             stream.ReadTimeout = 100
 
             ' This short delay is here to wait for the HF2 to send its initial welcome greeting

@@ -41,9 +41,17 @@ Public Class FormMainTests
     Public Sub ShowingTheFormConnectsAndSetsUpDev316()
         Assert.Equal("DEV316", form.Controls("Label3").Text)
         Assert.True(PumpUntil(Function() hf2.NodeValue("/dev316/auxins/0/averaging") = "32768"))
-        ' The welcome greeting holds no "Ch0=", so it is dropped and the boxes stay empty.
-        PumpUntil(Function() False, 500)
+        ' The welcome greeting holds no "Ch0=", so it is dropped and the boxes stay empty. With no
+        ' data waiting, a tick reads nothing, so the window never waits on the 100 ms read timeout.
+        Dim longest As Long
+        Dim watch As New Stopwatch()
+        PumpUntil(Function()
+                      longest = Math.Max(longest, watch.ElapsedMilliseconds)
+                      watch.Restart()
+                      Return False
+                  End Function, 500)
         Assert.Equal(" ", Readings())
+        Assert.True(longest < 100, longest & " ms")
     End Sub
 
     <Fact>
