@@ -45,7 +45,6 @@ Public Class FormMain
         End If
 
         Dim output As New Text.StringBuilder
-        Dim tempBuf As New [String]("")
 
         Try
             ' We use sr.Peek to determine if we have something to read: it gives -1 when the reader's
