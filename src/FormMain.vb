@@ -178,7 +178,7 @@ Public Class FormMain
 
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonSubscribe.Click
+    Private Sub ButtonSubscribe_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonSubscribe.Click
 
         ' Subscribe to changes in the value of the Aux Inputs for a given device
 
@@ -192,7 +192,7 @@ Public Class FormMain
 
     End Sub
 
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonUnsubscribe.Click
+    Private Sub ButtonUnsubscribe_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonUnsubscribe.Click
 
         ' Unsubscribe from updates of the AuxIn for a given device
 
