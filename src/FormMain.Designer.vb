@@ -30,7 +30,7 @@ Partial Class FormMain
         Me.LabelCh1 = New System.Windows.Forms.Label
         Me.ButtonSubscribe = New System.Windows.Forms.Button
         Me.ButtonUnsubscribe = New System.Windows.Forms.Button
-        Me.Label3 = New System.Windows.Forms.Label
+        Me.LabelDevice = New System.Windows.Forms.Label
         Me.SuspendLayout()
         '
         'TimerReceive
@@ -88,20 +88,20 @@ Partial Class FormMain
         Me.ButtonUnsubscribe.Text = "Unsubscribe"
         Me.ButtonUnsubscribe.UseVisualStyleBackColor = True
         '
-        'Label3
+        'LabelDevice
         '
-        Me.Label3.AutoSize = True
-        Me.Label3.Location = New System.Drawing.Point(12, 74)
-        Me.Label3.Name = "Label3"
-        Me.Label3.Size = New System.Drawing.Size(0, 13)
-        Me.Label3.TabIndex = 5
+        Me.LabelDevice.AutoSize = True
+        Me.LabelDevice.Location = New System.Drawing.Point(12, 74)
+        Me.LabelDevice.Name = "LabelDevice"
+        Me.LabelDevice.Size = New System.Drawing.Size(0, 13)
+        Me.LabelDevice.TabIndex = 5
         '
         'FormMain
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(252, 109)
-        Me.Controls.Add(Me.Label3)
+        Me.Controls.Add(Me.LabelDevice)
         Me.Controls.Add(Me.ButtonUnsubscribe)
         Me.Controls.Add(Me.ButtonSubscribe)
         Me.Controls.Add(Me.LabelCh1)
@@ -121,6 +121,6 @@ Partial Class FormMain
     Friend WithEvents LabelCh1 As System.Windows.Forms.Label
     Friend WithEvents ButtonSubscribe As System.Windows.Forms.Button
     Friend WithEvents ButtonUnsubscribe As System.Windows.Forms.Button
-    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents LabelDevice As System.Windows.Forms.Label
 
 End Class

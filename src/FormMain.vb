@@ -165,7 +165,7 @@ Public Class FormMain
 
             ' This tells us that the DEV316 is connected and ready
             ' remove this or change this to your own device
-            Label3.Text = "DEV316"
+            LabelDevice.Text = "DEV316"
 
             ' The averaging path below is relative, so this must be sent first.
             sendCommand("cd dev316")

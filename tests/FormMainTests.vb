@@ -39,7 +39,7 @@ Public Class FormMainTests
 
     <Fact>
     Public Sub ShowingTheFormConnectsAndSetsUpDev316()
-        Assert.Equal("DEV316", form.Controls("Label3").Text)
+        Assert.Equal("DEV316", form.Controls("LabelDevice").Text)
         Assert.True(PumpUntil(Function() hf2.NodeValue("/dev316/auxins/0/averaging") = "32768"))
         ' The welcome greeting holds no "Ch0=", so it is dropped and the boxes stay empty. With no
         ' data waiting, a tick reads nothing, so the window never waits on the 100 ms read timeout.
