@@ -22,12 +22,12 @@ Public Class FormMain
         send = send & vbCr & vbLf
 
         ' We need to convert the string to a byte array
-        Dim ba2 As Byte()
+        Dim bytes As Byte()
         ' Characters outside ASCII are sent as '?'.
-        ba2 = System.Text.Encoding.ASCII.GetBytes(send)
+        bytes = System.Text.Encoding.ASCII.GetBytes(send)
 
         Try
-            stream.Write(ba2, 0, ba2.Length)
+            stream.Write(bytes, 0, bytes.Length)
         Catch
             ' The connection is lost
             connected = False
