@@ -1,4 +1,4 @@
-' The jobs through FormMain as the program shows it, against the HF2 stand-in running in-process.
+' FormMain as the program shows it, against the HF2 stand-in running in-process.
 ' All tests share port 8005, so they stay in this one class, which xunit runs one test at a time.
 Public Class FormMainTests
     Implements IDisposable

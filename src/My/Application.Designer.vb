@@ -1,6 +1,6 @@
 Namespace My
 
-    'The start: My.Application runs FormMain as the main form.
+    'My.Application runs FormMain as the main form.
     Partial Friend Class MyApplication
 
         <Global.System.Diagnostics.DebuggerStepThroughAttribute()> _
